@@ -182,9 +182,10 @@ Public Class Form
                     .RestoreDirectory = True
                     If .ShowDialog() = DialogResult.OK Then
                         gstrBatchFile = .FileName
+                        txtBatchFile.Text = gstrBatchFile
                         ' Same path and base-name split as in cmdGo_Click.
-                        gstrBatchFilePath = StrReverse(Replace(StrReverse(gstrBatchFile), "*", "*", InStr(StrReverse(gstrBatchFile), "\"), -1))
-                        gstrBatchFileName = Replace(gstrBatchFile, "*", "*", InStrRev(gstrBatchFile, "\") + 1, -1)
+                        gstrBatchFilePath = StrReverse(Replace(StrReverse(gstrBatchFile), "*", "*", InStr(StrReverse(gstrBatchFile), IO.Path.DirectorySeparatorChar), -1))
+                        gstrBatchFileName = Replace(gstrBatchFile, "*", "*", InStrRev(gstrBatchFile, IO.Path.DirectorySeparatorChar) + 1, -1)
                         gstrBatchFileName = StrReverse(Replace(StrReverse(gstrBatchFileName), "*", "*", InStr(StrReverse(gstrBatchFileName), ".") + 1, -1))
                     End If
                 End With
@@ -220,11 +221,11 @@ Public Class Form
             If gstrSourceFile <> "" Then
                 gstrSourceFileExt = Strings.Right(gstrSourceFile, 3)
                 ' Replace with an empty count starts its result at the given position, so
-                ' replacing "*" with "*" acts as Mid. Reversing and cutting at the first "\" keeps
-                ' the folder with its trailing backslash: "C:\data\in.csv" gives "C:\data\".
-                gstrSourceFilePath = StrReverse(Replace(StrReverse(gstrSourceFile), "*", "*", InStr(StrReverse(gstrSourceFile), "\"), -1))
-                ' Takes everything after the last backslash: "C:\data\in.csv" gives "in.csv".
-                gstrSourceFileName = Replace(gstrSourceFile, "*", "*", InStrRev(gstrSourceFile, "\") + 1, -1)
+                ' replacing "*" with "*" acts as Mid. Reversing and cutting at the first folder
+                ' separator keeps the folder with its trailing separator: "C:\data\in.csv" gives "C:\data\".
+                gstrSourceFilePath = StrReverse(Replace(StrReverse(gstrSourceFile), "*", "*", InStr(StrReverse(gstrSourceFile), IO.Path.DirectorySeparatorChar), -1))
+                ' Takes everything after the last folder separator: "C:\data\in.csv" gives "in.csv".
+                gstrSourceFileName = Replace(gstrSourceFile, "*", "*", InStrRev(gstrSourceFile, IO.Path.DirectorySeparatorChar) + 1, -1)
                 ' Cuts the reversed name after its first "." to drop the last extension: "in.csv"
                 ' gives "in". A name without a dot is kept whole.
                 gstrSourceFileName = StrReverse(Replace(StrReverse(gstrSourceFileName), "*", "*", InStr(StrReverse(gstrSourceFileName), ".") + 1, -1))
@@ -233,8 +234,8 @@ Public Class Form
                 gbooReplicateHeader = chbReplicateHeader.CheckState
                 ' Same split for the output base name, so files land in that folder as
                 ' "<name>-NN.<ext>".
-                gstrBatchFilePath = StrReverse(Replace(StrReverse(gstrBatchFile), "*", "*", InStr(StrReverse(gstrBatchFile), "\"), -1))
-                gstrBatchFileName = Replace(gstrBatchFile, "*", "*", InStrRev(gstrBatchFile, "\") + 1, -1)
+                gstrBatchFilePath = StrReverse(Replace(StrReverse(gstrBatchFile), "*", "*", InStr(StrReverse(gstrBatchFile), IO.Path.DirectorySeparatorChar), -1))
+                gstrBatchFileName = Replace(gstrBatchFile, "*", "*", InStrRev(gstrBatchFile, IO.Path.DirectorySeparatorChar) + 1, -1)
                 gstrBatchFileName = StrReverse(Replace(StrReverse(gstrBatchFileName), "*", "*", InStr(StrReverse(gstrBatchFileName), ".") + 1, -1))
                 ' Digit count of the batch count, used to zero-pad file numbers so they sort in
                 ' order. 12 batches gives Floor(1.08) + 1 = 2, so files are numbered "-01" to
@@ -468,13 +469,13 @@ Public Class Form
                         ' Rounds to three significant digits before saving. "12345" gives power 2,
                         ' 123.45 rounds to 123, and 12300 is stored. Midpoints go to even, so
                         ' "12250" stores 12200.
-                        My.Computer.Registry.SetValue(REG_KEYPATH, REG_BATCHSIZE, CLng(Math.Round(CDbl(txtBatchSize.Text) / (10 ^ intPower), 0) * (10 ^ intPower)), RegistryValueKind.String)
+                        My.Computer.Registry.SetValue(REG_KEYPATH, REG_BATCHSIZE, CLng(Math.Round(CDbl(txtBatchSize.Text) / (10 ^ intPower), 0) * (10 ^ intPower)).ToString, RegistryValueKind.String)
                     End If
                 End If
             End If
             ' Booleans are stored as "True" or "False" strings and converted back on load.
-            My.Computer.Registry.SetValue(REG_KEYPATH, REG_HASHEADER, chbHeader.Checked, RegistryValueKind.String)
-            My.Computer.Registry.SetValue(REG_KEYPATH, REG_ADDHEADER, chbReplicateHeader.Checked, RegistryValueKind.String)
+            My.Computer.Registry.SetValue(REG_KEYPATH, REG_HASHEADER, chbHeader.Checked.ToString, RegistryValueKind.String)
+            My.Computer.Registry.SetValue(REG_KEYPATH, REG_ADDHEADER, chbReplicateHeader.Checked.ToString, RegistryValueKind.String)
 
         Catch exception As Exception
             MsgBox("Error: " + exception.Message + " Please report it to the vendor.", vbOKOnly, APP_NAME)

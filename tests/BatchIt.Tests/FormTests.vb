@@ -44,10 +44,17 @@ Public Class FormTests
     End Sub
 
     ''' <summary>Types text into a box and presses Enter.</summary>
-    Private Function EnterText(ByVal box As TextBox, ByVal text As String, ByVal ParamArray replies() As Object) As List(Of String)
+    Private Function EnterText(ByVal box As TextBox, ByVal text As String) As List(Of String)
         box.Text = text
-        Return Modal.Answer(Sub() Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter)), replies)
+        Return Modal.Answer(Sub() Raise(box, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
     End Function
+
+    ''' <summary>Starts the window with a typed source of a header and count data lines.</summary>
+    Private Sub StartWith(ByVal count As Integer, ByVal size As String)
+        Start()
+        EnterText(form.txtSourceFile, MakeSource(count))
+        EnterText(form.txtBatchSize, size)
+    End Sub
 
     Private Function Go(ByVal ParamArray replies() As Object) As List(Of String)
         Return Modal.Answer(Sub() form.cmdGo.PerformClick(), replies)
@@ -152,8 +159,7 @@ Public Class FormTests
     ' Job 6
     <Fact>
     Public Sub ZeroBlankOrTextSizeDisablesGo()
-        Start()
-        EnterText(form.txtSourceFile, MakeSource(11))
+        StartWith(11, "4")
         For Each entry In {"0", "", "abc"}
             EnterText(form.txtBatchSize, "4")
             Assert.True(form.cmdGo.Enabled)
@@ -178,9 +184,7 @@ Public Class FormTests
     ' Job 9
     <Fact>
     Public Sub GoSplitsWithTheHeaderInEveryFile()
-        Start()
-        EnterText(form.txtSourceFile, MakeSource(11))
-        EnterText(form.txtBatchSize, "4")
+        StartWith(11, "4")
         Assert.Equal({"3 batch files have been created."}, Go())
         Assert.Equal({"id,name", "1", "2", "3", "4"}, Batch("in-1.csv"))
         Assert.Equal({"id,name", "5", "6", "7", "8"}, Batch("in-2.csv"))
@@ -189,9 +193,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub WithoutReplicateOrHeaderTheFirstLineIsNotRepeated()
-        Start()
-        EnterText(form.txtSourceFile, MakeSource(11))
-        EnterText(form.txtBatchSize, "4")
+        StartWith(11, "4")
         form.chbReplicateHeader.Checked = False
         Go()
         Assert.Equal({"1", "2", "3", "4"}, Batch("in-1.csv"))
@@ -205,9 +207,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub NumbersArePaddedToTheDigitsOfTheCount()
-        Start()
-        EnterText(form.txtSourceFile, MakeSource(11))
-        EnterText(form.txtBatchSize, "1")
+        StartWith(11, "1")
         Assert.Equal({"11 batch files have been created."}, Go())
         Assert.Equal({"id,name", "1"}, Batch("in-01.csv"))
         Assert.Equal({"id,name", "11"}, Batch("in-11.csv"))
@@ -215,9 +215,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub AnExistingGroupIsDeletedOnlyAfterYes()
-        Start()
-        EnterText(form.txtSourceFile, MakeSource(11))
-        EnterText(form.txtBatchSize, "4")
+        StartWith(11, "4")
         MakeFile("in-9.csv", {"old"})
         Assert.Equal({"Batch file group exists. Ok to delete?"}, Go(DialogResult.No))
         Assert.Equal({"in-9.csv"}, Directory.GetFiles(folder, "in-*").Select(Function(f) Path.GetFileName(f)))
@@ -228,8 +226,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub UnregisteredRunStopsAtTheLineLimit()
-        Start()
-        EnterText(form.txtSourceFile, MakeSource(5999))
+        StartWith(5999, "1000")
         Assert.Equal({"Unregistered version is limited to 5000 lines. Registration is FREE.",
                       "5 batch files created but only 5000 lines were processed because BatchIt! is not registered. Registration is FREE."}, Go())
         Assert.Equal("4999", Batch("in-5.csv").Last())

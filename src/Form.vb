@@ -52,13 +52,14 @@ Public Class Form
             Me.Text = APP_NAME + " v" + APP_VERSION
             cmdGo.Enabled = False
             ' Registry values come back as strings and are converted implicitly, since they are
-            ' written as REG_SZ.
-            glngBatchSize = My.Computer.Registry.GetValue(REG_KEYPATH, REG_BATCHSIZE, DEFAULT_BATCH_SIZE)
+            ' written as REG_SZ. GetValue gives Nothing while the key does not exist yet, so the
+            ' defaults are applied again there.
+            glngBatchSize = If(My.Computer.Registry.GetValue(REG_KEYPATH, REG_BATCHSIZE, DEFAULT_BATCH_SIZE), DEFAULT_BATCH_SIZE)
             txtBatchSize.Text = glngBatchSize.ToString
             ' Setting chbHeader can fire CheckedChanged, which forces chbReplicateHeader. The
             ' saved replicate value must be applied after it to survive.
-            chbHeader.Checked = My.Computer.Registry.GetValue(REG_KEYPATH, REG_HASHEADER, DEFAULT_HEADER_CHECKED)
-            chbReplicateHeader.Checked = My.Computer.Registry.GetValue(REG_KEYPATH, REG_ADDHEADER, DEFAULT_HEADER_REPLICATE)
+            chbHeader.Checked = If(My.Computer.Registry.GetValue(REG_KEYPATH, REG_HASHEADER, DEFAULT_HEADER_CHECKED), DEFAULT_HEADER_CHECKED)
+            chbReplicateHeader.Checked = If(My.Computer.Registry.GetValue(REG_KEYPATH, REG_ADDHEADER, DEFAULT_HEADER_REPLICATE), DEFAULT_HEADER_REPLICATE)
             tip.SetToolTip(cmdBrowseSource, "Browse for file")
             tip.SetToolTip(cmdBrowseBatch, "Browse for file")
             tip.SetToolTip(cmdRegister, "Registration is free!")
@@ -90,7 +91,7 @@ Public Class Form
         Try
             dlgSourceFile = New OpenFileDialog
             With dlgSourceFile
-                .InitialDirectory = "My Documents"
+                .InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
                 .Filter = "Text Files (*.csv; *.txt)|*.csv;*.txt|All Files (*.*)|*.*"
                 .Title = "Select a Text File"
                 .RestoreDirectory = True
@@ -171,7 +172,7 @@ Public Class Form
         Try
             dlgBatchFile = New SaveFileDialog
             If gstrSourceFile <> "" Then
-                gstrSourceFileExt = Strings.Right(gstrSourceFile, 3)
+                gstrSourceFileExt = Mid(IO.Path.GetExtension(gstrSourceFile), 2)
                 With dlgBatchFile
                     .Filter = "Text Files (*." + gstrSourceFileExt + ")|*." + gstrSourceFileExt + "|All Files (*.*)|*.*"
                     .Title = "Select a Destination and File Name"
@@ -219,7 +220,7 @@ Public Class Form
 
         Try
             If gstrSourceFile <> "" Then
-                gstrSourceFileExt = Strings.Right(gstrSourceFile, 3)
+                gstrSourceFileExt = Mid(IO.Path.GetExtension(gstrSourceFile), 2)
                 ' Replace with an empty count starts its result at the given position, so
                 ' replacing "*" with "*" acts as Mid. Reversing and cutting at the first folder
                 ' separator keeps the folder with its trailing separator: "C:\data\in.csv" gives "C:\data\".
@@ -680,8 +681,10 @@ Public Class Form
                         Me.Cursor = Cursors.WaitCursor
                         streSourceFile = My.Computer.FileSystem.OpenTextFileReader(gstrSourceFile)
                         glngNumberOfLines = 0
+                        gstrSourceFileFirstLine = ""
                         Do While Not streSourceFile.EndOfStream
-                            streSourceFile.ReadLine()
+                            ' Holds the first non-empty line for the preview label, as the browse does.
+                            If gstrSourceFileFirstLine = "" Then gstrSourceFileFirstLine = streSourceFile.ReadLine() Else streSourceFile.ReadLine()
                             glngNumberOfLines += 1
                         Loop
                         streSourceFile.Close()
@@ -689,6 +692,7 @@ Public Class Form
                         Me.Cursor = Cursors.Default
                         If glngNumberOfLines > 0 Then
                             lblRowCount.Text = Format(glngNumberOfLines, "#,##0") + " lines in file"
+                            lblFirstLineContent.Text = gstrSourceFileFirstLine
                             If IsNumeric(txtBatchSize.Text) And Not (txtBatchSize.Text = "Infinity") Then
                                 glngBatchSize = txtBatchSize.Text
                                 If CLng(txtBatchSize.Text) > 0 Then
@@ -706,6 +710,7 @@ Public Class Form
                         Else
                             MsgBox("Source File is empty. Please select another file.", vbOKOnly, APP_NAME)
                             lblRowCount.Text = ""
+                            lblFirstLineContent.Text = ""
                             glngNumberOfLines = 0
                             txtBatches.Text = ""
                             glngBatches = 0
@@ -717,6 +722,7 @@ Public Class Form
                     Else
                         MsgBox("Source File does not exist. Please re-enter or select a valid text file.", vbOKOnly, APP_NAME)
                         lblRowCount.Text = ""
+                        lblFirstLineContent.Text = ""
                         glngNumberOfLines = 0
                         txtBatches.Text = ""
                         glngBatches = 0
@@ -729,6 +735,7 @@ Public Class Form
             Else
                 gstrSourceFile = ""
                 lblRowCount.Text = ""
+                lblFirstLineContent.Text = ""
                 glngNumberOfLines = 0
                 txtBatches.Text = ""
                 glngBatches = 0
@@ -968,7 +975,7 @@ Public Class Form
                 ValidateForm = False
                 txtBatchSize.BackColor = Color.MistyRose
                 tip.SetToolTip(txtBatchSize, "Batch File size may not be blank")
-            Else
+            ElseIf txtBatchSize.Text <> "" Then
                 ValidateForm = False
                 txtBatchSize.BackColor = Color.MistyRose
                 tip.SetToolTip(txtBatchSize, "Batch File size must be numeric")

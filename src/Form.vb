@@ -215,7 +215,7 @@ Public Class Form
         Dim lngLineCounter As Long = 0
         Dim lngProgressCounter As Long = 0
         Dim strHeader As String = ""
-        Dim strTempString As String = ""
+        Dim strLine As String = ""
         Dim i As Integer = 0
 
         Try
@@ -284,12 +284,12 @@ Public Class Form
 
                         'Start a new batch file
                         lngLineCounter += 1
-                        strTempString = streSourceFile.ReadLine()
+                        strLine = streSourceFile.ReadLine()
                         ' Only the very first source line can be the header. The next line is read
                         ' in its place, and the progress count is advanced for the consumed line.
                         If lngBatchFileNumber = 1 AndAlso lngLineCounter = 1 AndAlso gbooHeader Then
-                            strHeader = strTempString
-                            strTempString = streSourceFile.ReadLine()
+                            strHeader = strLine
+                            strLine = streSourceFile.ReadLine()
                             lngProgressCounter += 1
                         End If
                         If lngLineCounter = 1 Then
@@ -306,10 +306,10 @@ Public Class Form
 
                         'Put a line into this batch file
                         If (lngLineCounter < glngBatchSize) And (Not streSourceFile.EndOfStream) Then
-                            streBatchFile.WriteLine(strTempString)
+                            streBatchFile.WriteLine(strLine)
                         Else
                             'This line finishes a batch file
-                            streBatchFile.Write(strTempString)
+                            streBatchFile.Write(strLine)
                             streBatchFile.Close()
                             streBatchFile = Nothing
                         End If
@@ -505,7 +505,7 @@ Public Class Form
     End Sub
 
     'Visit website
-    Private Sub lblWebSite_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblVisitWebSite.LinkClicked
+    Private Sub lblVisitWebSite_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblVisitWebSite.LinkClicked
         Try
             Process.Start("http://vendor.example/index.php?page=batchit")
         Catch exception As Exception
@@ -628,7 +628,7 @@ Public Class Form
                 e.SuppressKeyPress = True
                 e.Handled = True
                 txtBatches.SelectionStart = Len(txtBatches.Text)
-                UpdateBatchFields(txtBatches.Name.ToString)
+                UpdateBatchFields(txtBatches.Name)
             ElseIf (e.Control And (e.KeyCode = Keys.A)) Then
                 e.SuppressKeyPress = True
                 e.Handled = True

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Each job of the main window, run through the real Form as its handlers are joined. Every test
+''' The main window's tasks, run through the real Form as its handlers are joined. Every test
 ''' starts from a clean settings key and its own folder, and runs unregistered.
 ''' </summary>
 Public Class FormTests
@@ -64,7 +64,6 @@ Public Class FormTests
         Return IO.File.ReadAllLines(Path.Combine(folder, name))
     End Function
 
-    ' Job 1
     <Fact>
     Public Sub StartShowsDefaultsAndNotices()
         Assert.Equal({EXPIRED, NO_LICENSE}, Start())
@@ -76,7 +75,6 @@ Public Class FormTests
         Assert.False(form.cmdGo.Enabled)
     End Sub
 
-    ' Job 2
     <Fact>
     Public Sub BrowseSourceCountsTheFileAndRefusesAnEmptyOne()
         Dim source = MakeSource(11)
@@ -94,7 +92,6 @@ Public Class FormTests
         Assert.False(form.cmdGo.Enabled)
     End Sub
 
-    ' Job 3
     <Fact>
     Public Sub TypedSourceIsCountedOrRefused()
         Start()
@@ -115,7 +112,6 @@ Public Class FormTests
         Assert.False(form.cmdGo.Enabled)
     End Sub
 
-    ' Job 4
     <Fact>
     Public Sub BrowseOutputShowsTheChoiceAndGoWritesThere()
         Start()
@@ -129,7 +125,6 @@ Public Class FormTests
         Assert.Equal(12, Batch("out/part-1.csv").Length)
     End Sub
 
-    ' Job 5
     <Fact>
     Public Sub GoWritesBesideTheTypedOutputBase()
         Start()
@@ -142,7 +137,6 @@ Public Class FormTests
         Assert.False(IO.File.Exists(Path.Combine(folder, "in-1.csv")))
     End Sub
 
-    ' Jobs 6 and 7
     <Fact>
     Public Sub SizeAndCountFollowEachOther()
         Start()
@@ -156,7 +150,6 @@ Public Class FormTests
         Assert.Equal("2", form.txtBatchSize.Text)
     End Sub
 
-    ' Job 6
     <Fact>
     Public Sub ZeroBlankOrTextSizeDisablesGo()
         StartWith(11, "4")
@@ -169,7 +162,6 @@ Public Class FormTests
         Next
     End Sub
 
-    ' Job 8
     <Fact>
     Public Sub HeaderBoxRulesReplicate()
         Start()
@@ -181,7 +173,6 @@ Public Class FormTests
         Assert.True(form.chbReplicateHeader.Enabled)
     End Sub
 
-    ' Job 9
     <Fact>
     Public Sub GoSplitsWithTheHeaderInEveryFile()
         StartWith(11, "4")
@@ -233,7 +224,6 @@ Public Class FormTests
         Assert.False(IO.File.Exists(Path.Combine(folder, "in-6.csv")))
     End Sub
 
-    ' Job 10
     <Fact>
     Public Sub RegisterRefusesWrongCodesAndStoresNothing()
         Start()
@@ -256,7 +246,6 @@ Public Class FormTests
         Assert.True(form.cmdRegister.Visible)
     End Sub
 
-    ' Job 11
     <Fact>
     Public Sub HelpButtonOpensTheInstructions()
         Start()
@@ -267,7 +256,7 @@ Public Class FormTests
         help.Dispose()
     End Sub
 
-    ' Job 12: Mono's shell-execute cannot open a browser, so the system's refusal is what shows.
+    ' Mono's shell-execute cannot open a browser, so the system's refusal is what shows.
     <Fact>
     Public Sub WebSiteLinkAsksTheSystemToOpenThePage()
         Start()
@@ -275,7 +264,6 @@ Public Class FormTests
         Assert.Matches("^Error: .+ Please report it to the vendor\.$", Assert.Single(texts))
     End Sub
 
-    ' Job 13
     <Fact>
     Public Sub ExitSavesSettingsThatTheNextStartReads()
         Start()
